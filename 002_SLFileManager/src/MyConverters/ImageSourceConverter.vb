@@ -40,9 +40,9 @@ Public Class ImageSourceConverter
         ' This comparison is case-sensitive, so only a lowercase "gif" extension goes through the
         ' handler. The icon paths all end in ".png" and never take this route.
         If getExtFromFilename(imageSource) = "gif" Then
-            tmpUri = New Uri(base & "ConvertGif.ashx?link=" & imageSource, UriKind.Relative)
+            tmpUri = New Uri(base & "ConvertGif.ashx?link=" & imageSource, UriKind.Absolute)
         Else
-            tmpUri = New Uri(base & imageSource, UriKind.Relative)
+            tmpUri = New Uri(base & imageSource, UriKind.Absolute)
         End If
         
         Dim bif As New BitmapImage(tmpUri)

@@ -1,0 +1,14 @@
+Partial Public Class App
+    Inherits Global.System.Windows.Application
+
+    Private _contentLoaded As Boolean
+
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/SLFileManager;component/App.xaml", Global.System.UriKind.Relative))
+    End Sub
+End Class
