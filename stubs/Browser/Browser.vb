@@ -97,7 +97,7 @@ Module Browser
         Console.WriteLine("Path: " & Named(Of TextBlock)("Path").Text)
         Console.WriteLine("PathTooltip: " & Named(Of TextBlock)("PathTooltip").Text)
         For Each popup In {Named(Of Popup)("PopupUpload"), Named(Of Popup)("PopupFolderName"), Named(Of Popup)("PopupAddFolder")}.Where(Function(p) p.IsOpen)
-            Console.WriteLine("open: " & popup.Name & " " & String.Join(" ", Elements(popup).Skip(1).Select(AddressOf Describe).Where(Function(d) d <> "")))
+            Console.WriteLine("open: " & popup.Name & " " & Describe(popup.Child))
         Next
         Console.WriteLine("end")
     End Sub

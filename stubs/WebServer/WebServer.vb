@@ -2,6 +2,8 @@
 ''' Stand-in for IIS and the web site that hosts the service: "WebServer ROOT PORT" takes ROOT as
 ''' the site's root folder (FileTree.PathName) and serves FileManagerService at
 ''' http://127.0.0.1:PORT/FileManagerService.svc with BasicHttpBinding, until standard input closes.
+''' It also takes the upload control's posts at FileUpload.ashx?path=FOLDER-URL&amp;name=FILE, the
+''' file's bytes as the body, and writes the file into ROOT + FOLDER-URL.
 ''' </summary>
 Module WebServer
 
@@ -11,9 +13,30 @@ Module WebServer
         Dim host As New ServiceHost(GetType(FileManagerService), site)
         host.AddServiceEndpoint(GetType(IFileManagerService), New BasicHttpBinding(), "FileManagerService.svc")
         host.Open()
+        Dim uploads As New Net.HttpListener()
+        uploads.Prefixes.Add("http://*:" & args(1) & "/FileUpload.ashx/")
+        uploads.Start()
+        uploads.BeginGetContext(AddressOf Upload, uploads)
         Console.WriteLine("serving " & FileTree.PathName & " at " & site.ToString() & "FileManagerService.svc")
         Console.In.ReadToEnd()
+        uploads.Close()
         host.Close()
+    End Sub
+
+    Private Sub Upload(ByVal result As IAsyncResult)
+        Dim uploads As Net.HttpListener = CType(result.AsyncState, Net.HttpListener)
+        Dim context As Net.HttpListenerContext = uploads.EndGetContext(result)
+        uploads.BeginGetContext(AddressOf Upload, uploads)
+        Try
+            Dim folder As String = FileTree.PathName & context.Request.QueryString("path")
+            Using file As IO.FileStream = IO.File.Create(IO.Path.Combine(folder, IO.Path.GetFileName(context.Request.QueryString("name"))))
+                context.Request.InputStream.CopyTo(file)
+            End Using
+        Catch ex As Exception
+            Console.WriteLine("upload failed: " & ex.Message)
+            context.Response.StatusCode = 500
+        End Try
+        context.Response.Close()
     End Sub
 
 End Module
