@@ -36,7 +36,7 @@ Public Class EventReceiver
 End Class
 
 Public Class EventTests
-    Private ReadOnly _Root As String = Site.Serve()
+    Private ReadOnly _Root As String = Serve()
 
     <Fact>
     Public Sub J14_EachIngAndEdEventReachesABoundReceiverInOrder()
@@ -83,7 +83,7 @@ Public Class WireTests
 
     <Fact>
     Public Sub J15_ClientLibraryCallsTheRunningService()
-        Dim client = _Server.Client()
+        Dim client = ServiceClient(_Server)
         Dim root As ServerFolder = client.GetFileTreeAll().Single()
         Assert.Equal({"dom", "other"}, root.SubFolders.Select(Function(f) f.FolderName).OrderBy(Function(n) n))
         Dim dom As ServerFolder = client.GetFileTreeDomain("dom").Single()
@@ -95,7 +95,7 @@ Public Class WireTests
 
     <Fact>
     Public Sub AFailingOperationReachesTheClientAsAFault()
-        Dim client = _Server.Client()
+        Dim client = ServiceClient(_Server)
         Assert.Throws(Of ServiceModel.FaultException)(Function() client.DeleteFolder(_Server.Root, "missing"))
         client.Abort()
     End Sub

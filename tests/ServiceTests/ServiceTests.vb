@@ -1,9 +1,26 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Module Served
+    ''' <summary>
+    ''' A new site as the in-process service's root, with nothing kept from another test.
+    ''' </summary>
+    Public Function Serve() As String
+        FileTree.PathName = Site.Make()
+        FileTree.Reset()
+        Return FileTree.PathName
+    End Function
+
+    Public Function ServiceClient(ByVal server As WebServerFixture) As SLFileManager.Web.FileManagerServiceReference.FileManagerServiceClient
+        Return New SLFileManager.Web.FileManagerServiceReference.FileManagerServiceClient(New ServiceModel.BasicHttpBinding(), New ServiceModel.EndpointAddress(server.Address & "FileManagerService.svc"))
+    End Function
+End Module
+
 ''' <summary>
 ''' The service's jobs through FileManagerService, the class WebServer hosts, on a site made for each
 ''' test.
 ''' </summary>
 Public Class ServiceJobTests
-    Private ReadOnly _Root As String = Site.Serve()
+    Private ReadOnly _Root As String = Serve()
     Private ReadOnly _Service As New FileManagerService()
 
     Private Function Names(ByVal folders As IEnumerable(Of ServerFolder)) As String

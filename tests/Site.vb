@@ -1,5 +1,3 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A site folder made for one test: top.txt, dom\a.txt (with a hidden file and thumbs.db beside
 ''' it), dom\type\b.jpg, dom\type\sub\c.pdf and the empty folder other.
@@ -16,12 +14,11 @@ Public Class Site
     End Function
 
     ''' <summary>
-    ''' A new site as the in-process service's root, with nothing kept from another test.
+    ''' A program built beside this test project, as the README builds it: stubs/NAME/bin/CONFIG/TFM/FILE.
     ''' </summary>
-    Public Shared Function Serve() As String
-        FileTree.PathName = Make()
-        FileTree.Reset()
-        Return FileTree.PathName
+    Public Shared Function Built(ByVal name As String, ByVal framework As String, ByVal file As String) As String
+        Dim output As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Return IO.Path.Combine(output.Parent.Parent.Parent.Parent.Parent.FullName, "stubs", name, "bin", output.Parent.Name, framework, file)
     End Function
 End Class
 
@@ -40,17 +37,13 @@ Public Class WebServerFixture
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
-        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WebServer.exe") & """ """ & Root & """ " & port) With {
+        Dim start As New ProcessStartInfo("mono", """" & Site.Built("WebServer", "net48", "WebServer.exe") & """ """ & Root & """ " & port) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         _Server = Process.Start(start)
         _Server.StandardOutput.ReadLine()
-        Address = "http://127.0.0.1:" & port & "/FileManagerService.svc"
+        Address = "http://127.0.0.1:" & port & "/"
     End Sub
-
-    Public Function Client() As SLFileManager.Web.FileManagerServiceReference.FileManagerServiceClient
-        Return New SLFileManager.Web.FileManagerServiceReference.FileManagerServiceClient(New ServiceModel.BasicHttpBinding(), New ServiceModel.EndpointAddress(Address))
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _Server.StandardInput.Close()
