@@ -69,10 +69,8 @@ Namespace System.Windows
                         SetAttached(target, child.Name.Namespace + child.Name.LocalName.Substring(0, dot), name, value)
                     ElseIf TypeOf prop.GetValue(target) Is ResourceDictionary Then
                         CType(prop.GetValue(target), ResourceDictionary)(valueElement.Attribute(X + "Key").Value) = value
-                    ElseIf TypeOf prop.GetValue(target) Is IList Then
-                        CType(prop.GetValue(target), IList).Add(value)
                     Else
-                        prop.SetValue(target, value)
+                        Assign(target, prop, value)
                     End If
                 Next
             Next
@@ -123,13 +121,20 @@ Namespace System.Windows
             For Each name As String In ContentProperties
                 Dim prop As PropertyInfo = target.GetType().GetProperty(name)
                 If prop Is Nothing Then Continue For
-                If TypeOf prop.GetValue(target) Is IList Then
-                    CType(prop.GetValue(target), IList).Add(child)
-                Else
-                    prop.SetValue(target, child)
-                End If
+                Assign(target, prop, child)
                 Return
             Next
+        End Sub
+
+        ''' <summary>
+        ''' Adds value to the property's collection, or sets the property to it.
+        ''' </summary>
+        Private Shared Sub Assign(ByVal target As Object, ByVal prop As PropertyInfo, ByVal value As Object)
+            If TypeOf prop.GetValue(target) Is IList Then
+                CType(prop.GetValue(target), IList).Add(value)
+            Else
+                prop.SetValue(target, value)
+            End If
         End Sub
 
         ''' <summary>

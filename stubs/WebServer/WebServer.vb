@@ -12,6 +12,7 @@ Module WebServer
         Dim site As New Uri("http://127.0.0.1:" & args(1) & "/")
         Dim host As New ServiceHost(GetType(FileManagerService), site)
         host.AddServiceEndpoint(GetType(IFileManagerService), New BasicHttpBinding(), "FileManagerService.svc")
+        host.Description.Behaviors.Add(New PlainFaults())
         host.Open()
         Dim uploads As New Net.HttpListener()
         uploads.Prefixes.Add("http://*:" & args(1) & "/FileUpload.ashx/")
@@ -40,3 +41,31 @@ Module WebServer
     End Sub
 
 End Module
+
+''' <summary>
+''' Sends a failed operation's fault as IIS does. Mono's own fault carries an Action header that a
+''' BasicHttpBinding client refuses to read.
+''' </summary>
+Friend Class PlainFaults
+    Implements Description.IServiceBehavior, Dispatcher.IErrorHandler
+
+    Public Sub ProvideFault(ByVal [error] As Exception, ByVal version As Channels.MessageVersion, ByRef fault As Channels.Message) Implements Dispatcher.IErrorHandler.ProvideFault
+        fault = Channels.Message.CreateMessage(version, Channels.MessageFault.CreateFault(FaultCode.CreateReceiverFaultCode("InternalServiceFault", ""), "The server was unable to process the request due to an internal error."), Nothing)
+    End Sub
+
+    Public Function HandleError(ByVal [error] As Exception) As Boolean Implements Dispatcher.IErrorHandler.HandleError
+        Return True
+    End Function
+
+    Public Sub ApplyDispatchBehavior(ByVal description As Description.ServiceDescription, ByVal host As ServiceHostBase) Implements Description.IServiceBehavior.ApplyDispatchBehavior
+        For Each dispatcher As Dispatcher.ChannelDispatcher In host.ChannelDispatchers
+            dispatcher.ErrorHandlers.Add(Me)
+        Next
+    End Sub
+
+    Public Sub AddBindingParameters(ByVal description As Description.ServiceDescription, ByVal host As ServiceHostBase, ByVal endpoints As ObjectModel.Collection(Of Description.ServiceEndpoint), ByVal parameters As Channels.BindingParameterCollection) Implements Description.IServiceBehavior.AddBindingParameters
+    End Sub
+
+    Public Sub Validate(ByVal description As Description.ServiceDescription, ByVal host As ServiceHostBase) Implements Description.IServiceBehavior.Validate
+    End Sub
+End Class
