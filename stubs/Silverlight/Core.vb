@@ -68,7 +68,6 @@ Namespace System.Windows
 
     Public Class ExceptionRoutedEventArgs
         Inherits RoutedEventArgs
-        Public Property ErrorException As Exception
     End Class
 
     Public Class RoutedPropertyChangedEventArgs(Of T)
