@@ -145,7 +145,7 @@ Public Interface IFileManagerService
     Function GetAllFileNames(ByVal baseDir As String) As String()
     
     <System.ServiceModel.OperationContractAttribute([Action]:="http://tempuri.org/IFileManagerService/GetFileTreeDomainAndType", ReplyAction:="http://tempuri.org/IFileManagerService/GetFileTreeDomainAndTypeResponse")>  _
-    Function GetFileTreeDomainAndType(ByVal domain As String, ByVal typepath As String) As FileManager.ServerFolder()
+    Function GetFileTreeDomainAndType(ByVal domain As String, ByVal typePath As String) As FileManager.ServerFolder()
     
     <System.ServiceModel.OperationContractAttribute([Action]:="http://tempuri.org/IFileManagerService/GetFileTreeDomain", ReplyAction:="http://tempuri.org/IFileManagerService/GetFileTreeDomainResponse")>  _
     Function GetFileTreeDomain(ByVal domain As String) As FileManager.ServerFolder()

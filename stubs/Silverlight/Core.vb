@@ -98,6 +98,10 @@ Namespace System.Windows
         Private _DataContext As Object
         Private _HasDataContext As Boolean
 
+        Public Sub New()
+            Deployment.Current.Dispatcher.InvalidateLayout()
+        End Sub
+
         Public Property DataContext As Object
             Get
                 If _HasDataContext OrElse Parent Is Nothing Then Return _DataContext

@@ -2,8 +2,9 @@ Imports System.Threading
 
 Namespace System.Windows.Threading
     ''' <summary>
-    ''' The UI thread's queue: work runs one item at a time, a layout pass after it, and an exception
-    ''' out of either goes to Application.UnhandledException. The thread that makes it gets it as its
+    ''' The UI thread's queue: work runs one item at a time, a layout pass once something has changed
+    ''' what is laid out (a new ItemsSource, new elements), and an exception out of either goes to
+    ''' Application.UnhandledException. The thread that makes it gets it as its
     ''' SynchronizationContext, which counts the asynchronous calls in flight.
     ''' </summary>
     Public Class Dispatcher
@@ -51,7 +52,6 @@ Namespace System.Windows.Threading
                 End SyncLock
                 If work IsNot Nothing Then
                     Run(work)
-                    _LayoutDirty = True
                 ElseIf _LayoutDirty Then
                     _LayoutDirty = False
                     Run(AddressOf Layout)

@@ -88,6 +88,8 @@ Public Class WireTests
         Assert.Equal({"dom", "other"}, root.SubFolders.Select(Function(f) f.FolderName).OrderBy(Function(n) n))
         Dim dom As ServerFolder = client.GetFileTreeDomain("dom").Single()
         Assert.Equal("dom/", dom.Files.Single().URLPath)
+        Dim typed As ServerFolder = client.GetFileTreeDomainAndType("dom", "type").Single()
+        Assert.Equal({"type", "b.jpg", "sub"}, {typed.FolderName, typed.Files.Single().FileName, typed.SubFolders.Single().FolderName})
         Assert.Equal("Folder wired added", client.AddFolder(_Server.Root & "\other", "wired"))
         Assert.True(Directory.Exists(Path.Combine(_Server.Root, "other", "wired")))
         client.Close()
