@@ -37,20 +37,21 @@ Public Class ImageManager
             If uri.IsAbsoluteUri Then
                 If Not String.IsNullOrEmpty(_converterUri) Then
                     Dim isNotHttpRequest As Boolean = True
-                    ' Case-sensitive match anywhere in the address, so "x.gif?y" also skips
-                    ' rerouting but ".GIF" does not.
-                    If uri.OriginalString.Contains(".gif") Then
+                    ' Match in any case anywhere in the address, so "x.gif?y" and ".GIF" also skip
+                    ' rerouting.
+                    If uri.OriginalString.ToLower().Contains(".gif") Then
                         isNotHttpRequest = False
                     End If
 
                     If isNotHttpRequest Then
-                        bitmap.UriSource = New Uri(String.Format(_converterUri, uri.AbsoluteUri), UriKind.Absolute)
+                        source = New BitmapImage(New Uri(String.Format(_converterUri, Uri.EscapeDataString(uri.AbsoluteUri)), UriKind.Absolute))
                     End If
                 End If
             End If
         End If
 
-        ' The bitmap was changed in place, so the same source object carries any rerouted address.
+        ' A rerouted address goes into a new bitmap, so a bitmap shared by several images keeps
+        ' its own address.
         img.Source = source
     End Sub
 End Class

@@ -159,16 +159,25 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub GetFileTreeDomainAndTypeAndSubTypeCompleted(sender As Object, e As GetFileTreeDomainAndTypeAndSubTypeCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Status.Text = "error on load in service"
+            Return
+        End If
         treeObj = e.Result
         TVFolders.ItemsSource = treeObj
         BackFromAsyncLoad = True
         If currentFolder Is Nothing Then
-            ' Only the first load chooses a default folder. Later reloads keep the previous one.
+            ' Only the first load, and the one after the folder is deleted, chooses a default
+            ' folder. Other reloads keep the previous one.
             currentFolder = treeObj(0)
         End If
     End Sub
 
     Private Sub GetFileTreeDomainAndTypeCompleted(sender As Object, e As GetFileTreeDomainAndTypeCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Status.Text = "error on load in service"
+            Return
+        End If
         treeObj = e.Result
         TVFolders.ItemsSource = treeObj
         BackFromAsyncLoad = True
@@ -178,6 +187,10 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub GetFileTreeDomainCompleted(sender As Object, e As GetFileTreeDomainCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Status.Text = "error on load in service"
+            Return
+        End If
         treeObj = e.Result
         TVFolders.ItemsSource = treeObj
         BackFromAsyncLoad = True
@@ -187,12 +200,16 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub GetFileTreeAllCompleted(sender As Object, e As GetFileTreeAllCompletedEventArgs)
-        ' The root returned by this call is hidden and its children become the top level. An empty
-        ' result, or a root with no subfolders, makes index 0 throw.
+        If e.Error IsNot Nothing Then
+            Status.Text = "error on load in service"
+            Return
+        End If
+        ' The root returned by this call is hidden and its children become the top level. A root
+        ' with no subfolders leaves no folder to choose.
         treeObj = e.Result
         TVFolders.ItemsSource = treeObj(0)._SubFolders
         BackFromAsyncLoad = True
-        If currentFolder Is Nothing Then
+        If currentFolder Is Nothing AndAlso treeObj(0)._SubFolders IsNot Nothing AndAlso treeObj(0)._SubFolders.Count > 0 Then
             currentFolder = treeObj(0)._SubFolders(0)
         End If
     End Sub
@@ -206,7 +223,7 @@ Partial Public Class MainPage
     ''' </summary>
     Private Sub TVFolders_LayoutUpdated(sender As Object, e As EventArgs) Handles TVFolders.LayoutUpdated
         If BackFromAsyncLoad Then
-            SelectFolder(CurrentFolderPath, CurrentFolderName)
+            If currentFolder IsNot Nothing Then SelectFolder(CurrentFolderPath, CurrentFolderName)
             BackFromAsyncLoad = False
         End If
     End Sub
@@ -252,7 +269,7 @@ Partial Public Class MainPage
 
         ' Resolved against the hosting page, not the XAP, so FileUpload.ashx must sit beside the
         ' page.
-        FileUploadCtrl.UploadUrl = New Uri(HtmlPage.Document.DocumentUri, "FileUpload.ashx?path=" & CurrentFolderURL & "/" & CurrentFolderName)
+        FileUploadCtrl.UploadUrl = New Uri(HtmlPage.Document.DocumentUri, "FileUpload.ashx?path=" & Uri.EscapeDataString(CurrentFolderURL & "/" & CurrentFolderName))
     End Sub
 
     Private Sub TVDragDrop_Drop(sender As Object, e As Microsoft.Windows.DragEventArgs) Handles TVDragDrop.Drop
@@ -340,9 +357,11 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub DeleteFolderCompleted(sender As Object, e As DeleteFolderCompletedEventArgs)
-        ' Whether the call failed or not, the tree is reloaded so the view matches the server.
+        ' Whether the call failed or not, the tree is reloaded so the view matches the server. The
+        ' deleted folder was the current one, so the reload chooses the default folder again.
         If e.Error Is Nothing Then
             Status.Text = e.Result
+            currentFolder = Nothing
         Else
             Status.Text = "error on add in service"
         End If

@@ -41,9 +41,9 @@ Public Class ServerFolder
         Next
         Dim currFile As IO.FileInfo
         For Each currFile In CurrentFolder.GetFiles()
-            If ((Not currFile.Attributes = IO.FileAttributes.Hidden) _
-                And (Not currFile.Attributes = IO.FileAttributes.System) _
-                And (Not currFile.Attributes = IO.FileAttributes.Temporary) _
+            If ((Not currFile.Attributes.HasFlag(IO.FileAttributes.Hidden)) _
+                And (Not currFile.Attributes.HasFlag(IO.FileAttributes.System)) _
+                And (Not currFile.Attributes.HasFlag(IO.FileAttributes.Temporary)) _
                 And (Not (currFile.Name.ToLower() = "thumbs.db"))) Then
                 Me.Files.Add(New ServerFile(currFile))
             End If

@@ -22,11 +22,22 @@ Public Class ConverterTests
         Assert.Equal("http://site/docs/photo.JPG", Preview(New ServerFile With {._URLPath = "docs/", ._FileName = "photo.JPG"}))
         Assert.Equal("http://site/Images/Mediatypes/word.png", Preview("letter.DocX"))
         Assert.Equal("http://site/ConvertGif.ashx?link=a.gif", Preview("a.gif"))
-        Assert.Equal("http://site/A.GIF", Preview("A.GIF"))
+        Assert.Equal("http://site/ConvertGif.ashx?link=A.GIF", Preview("A.GIF"))
         Assert.Equal("http://site/", Preview("readme"))
         Assert.Equal("http://site/", Preview("name."))
         Assert.Equal("http://site/", Preview("tool.exe"))
         Assert.Equal("http://site/", Preview(""))
+    End Sub
+
+    <Fact>
+    Public Sub J27_ARerouteLeavesABitmapSharedByTwoImagesAsItWas()
+        App.Resources("ImageConverterUri") = "http://site/Image.ashx?u={0}"
+        Dim bitmap As New System.Windows.Media.Imaging.BitmapImage(New Uri("http://site/p.jpg"))
+        Dim first As New System.Windows.Controls.Image(), second As New System.Windows.Controls.Image()
+        SLFileManager.ImageManager.SetImageSource(first, bitmap)
+        SLFileManager.ImageManager.SetImageSource(second, bitmap)
+        Assert.Equal("http://site/p.jpg", bitmap.UriSource.ToString())
+        Assert.Equal("http://site/Image.ashx?u=http%3A%2F%2Fsite%2Fp.jpg", CType(second.Source, System.Windows.Media.Imaging.BitmapImage).UriSource.AbsoluteUri)
     End Sub
 
     <Fact>

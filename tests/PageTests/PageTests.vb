@@ -34,6 +34,10 @@ Public Class PageTests
         Assert.Contains("tree:" & vbLf & "  * dom [TreeViewNodeStyleFull]" & vbLf & "    type [", Browse("?domain=dom", "show"))
         Assert.Contains("tree:" & vbLf & "  * type [TreeViewNodeStyleFull]" & vbLf & "    sub [TreeViewNodeStyleFull]" & vbLf & "files:" & vbLf & "  preview " & _Server.Address & "dom/type/b.jpg | b.jpg", Browse("?domain=dom&type=type", "show"))
         Assert.Contains("tree:" & vbLf & "  * sub [TreeViewNodeStyleFull]" & vbLf & "files:" & vbLf & "  preview " & _Server.Address & "Images/Mediatypes/pdf.png | c.pdf", Browse("?domain=dom&type=type&subtype=sub", "show"))
+        Directory.Delete(Disk("dom"), True)
+        Directory.Delete(Disk("other"), True)
+        Browse("", "click BtnRefresh")
+        Assert.StartsWith("tree:" & vbLf & "files:" & vbLf & "Status: " & vbLf, Browse("", "show"))
     End Sub
 
     <Fact>
@@ -83,6 +87,7 @@ Public Class PageTests
         Dim shown As String = Browse("", "select sub", "click BtnDeleteFolder", "OK", "show")
         Assert.Contains("MessageBox Verwijderen?: Weet je zeker dat je het map wilt verwijderen?", shown)
         Assert.Contains("Status: Folder sub deleted", shown)
+        Assert.Contains("  * dom [TreeViewNodeStyleFull]", shown)
         Assert.False(Directory.Exists(Disk("dom/type/sub")))
     End Sub
 
@@ -116,6 +121,9 @@ Public Class PageTests
         Dim shown As String = Browse("", "select sub", "click BtnUpload", "upload " & upload, "show")
         Assert.Equal("uploaded", File.ReadAllText(Disk("dom/type/sub/" & Path.GetFileName(upload))))
         Assert.Contains("| " & Path.GetFileName(upload) & " |", shown)
+        Directory.CreateDirectory(Disk("other/a&b#c+d"))
+        Browse("", "click BtnRefresh", "select a&b#c+d", "click BtnUpload", "upload " & upload)
+        Assert.True(File.Exists(Disk("other/a&b#c+d/" & Path.GetFileName(upload))))
     End Sub
 
     <Fact>
@@ -133,6 +141,8 @@ Public Class PageTests
         Browse("", "select sub")
         Directory.Delete(Disk("dom/type/sub"), True)
         Assert.Contains("Status: error on add in service", Browse("", "select sub", "click BtnDeleteFolder", "OK", "show"))
-        Assert.StartsWith("eval: throw new Error(""Unhandled Error in Silverlight Application ", Browse("?domain=missing"))
+        Dim missing As String = Browse("?domain=missing", "show", "click BtnRenameFolder")
+        Assert.Contains("Status: error on load in service", missing)
+        Assert.Contains("eval: throw new Error(""Unhandled Error in Silverlight Application ", missing)
     End Sub
 End Class

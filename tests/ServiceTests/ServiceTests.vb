@@ -52,6 +52,8 @@ Public Class ServiceJobTests
     Public Sub J5_J6_J7_FoldersFilesAndAllFileNames()
         Assert.Equal("sub", Names(_Service.GetFolders(Path.Combine(_Root, "dom"), "type")))
         Assert.Equal("b.jpg", _Service.GetFiles(Path.Combine(_Root, "dom"), "type").Single().FileName)
+        File.SetAttributes(Path.Combine(_Root, "dom", ".hidden"), FileAttributes.ReadOnly)
+        Assert.Equal("a.txt", _Service.GetFiles(_Root, "dom").Single().FileName)
         Assert.Equal({".hidden", "Thumbs.db", "a.txt", "b.jpg", "c.pdf"}, _Service.GetAllFileNames(Path.Combine(_Root, "dom")).OrderBy(Function(n) n, StringComparer.Ordinal))
     End Sub
 

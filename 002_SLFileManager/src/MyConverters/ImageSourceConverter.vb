@@ -37,10 +37,10 @@ Public Class ImageSourceConverter
         End If
 
         Dim tmpUri As Uri
-        ' This comparison is case-sensitive, so only a lowercase "gif" extension goes through the
-        ' handler. The icon paths all end in ".png" and never take this route.
-        If getExtFromFilename(imageSource) = "gif" Then
-            tmpUri = New Uri(base & "ConvertGif.ashx?link=" & imageSource, UriKind.Absolute)
+        ' A "gif" extension in any case goes through the handler. The icon paths all end in ".png"
+        ' and never take this route.
+        If getExtFromFilename(imageSource).ToLower() = "gif" Then
+            tmpUri = New Uri(base & "ConvertGif.ashx?link=" & Uri.EscapeDataString(imageSource), UriKind.Absolute)
         Else
             tmpUri = New Uri(base & imageSource, UriKind.Absolute)
         End If
