@@ -71,7 +71,7 @@ Public Class EventTests
 End Class
 
 ''' <summary>
-''' Over WCF: WebServer started on its own site, called through 001's FileManagerServiceClient.
+''' Over WCF: WebServer started on its own site, called through the client library's FileManagerServiceClient.
 ''' </summary>
 Public Class WireTests
     Implements IClassFixture(Of WebServerFixture)
