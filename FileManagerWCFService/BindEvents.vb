@@ -40,7 +40,6 @@ Public Class BindEvents
     Public Shared Function GetObject(ByVal className As String) As Type
 
         Dim Type As Type
-        Dim name As String
         Dim Domain As AppDomain = AppDomain.CurrentDomain
         Dim assemblies As System.Reflection.Assembly() = Domain.GetAssemblies
         Dim Asm As System.Reflection.Assembly
@@ -48,7 +47,6 @@ Public Class BindEvents
         'Busca el objeto en todos los assemblies
         className = className.Replace("-", "_")
         For Each Asm In assemblies
-            name = Asm.FullName
             ' Lookup ignores case and returns Nothing instead of throwing. It needs the
             ' namespace-qualified name, and the first matching assembly wins.
             Type = Asm.GetType(className, False, True)

@@ -36,14 +36,14 @@ Public Class ImageManager
             Dim uri As Uri = bitmap.UriSource
             If uri.IsAbsoluteUri Then
                 If Not String.IsNullOrEmpty(_converterUri) Then
-                    Dim isNotHttpRequest As Boolean = True
+                    Dim reroute As Boolean = True
                     ' Match in any case anywhere in the address, so "x.gif?y" and ".GIF" also skip
                     ' rerouting.
                     If uri.OriginalString.ToLower().Contains(".gif") Then
-                        isNotHttpRequest = False
+                        reroute = False
                     End If
 
-                    If isNotHttpRequest Then
+                    If reroute Then
                         source = New BitmapImage(New Uri(String.Format(_converterUri, Uri.EscapeDataString(uri.AbsoluteUri)), UriKind.Absolute))
                     End If
                 End If

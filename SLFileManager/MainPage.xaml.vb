@@ -232,7 +232,7 @@ Partial Public Class MainPage
         ' Matches on path and name rather than object identity, because every reload builds new
         ' ServerFolder objects. This is what lets the previous folder be found again in a fresh
         ' tree.
-        Dim treeViewItem As TreeViewItem = TreeViewExtensions.FindContainer(TVFolders, Function(t) CType((CType(t.DataContext, ServerFolder))._FullPath = serverPath And (CType(t.DataContext, ServerFolder))._FolderName = serverName, Boolean))
+        Dim treeViewItem As TreeViewItem = TreeViewExtensions.FindContainer(TVFolders, Function(t) CType(t.DataContext, ServerFolder)._FullPath = serverPath And CType(t.DataContext, ServerFolder)._FolderName = serverName)
         If treeViewItem IsNot Nothing Then
             treeViewItem.IsSelected = True
         End If
@@ -346,7 +346,7 @@ Partial Public Class MainPage
     End Sub
 
     Public Sub BtnDeleteFolder_Click(sender As Object, e As RoutedEventArgs)
-        Dim result As MessageBoxResult = MessageBox.Show(("Weet je zeker dat je het map wilt verwijderen?"), "Verwijderen?", MessageBoxButton.OKCancel)
+        Dim result As MessageBoxResult = MessageBox.Show("Weet je zeker dat je het map wilt verwijderen?", "Verwijderen?", MessageBoxButton.OKCancel)
 
         If result = MessageBoxResult.OK Then
             Dim svc As FileManagerServiceClient = GetServiceClient()
@@ -498,7 +498,7 @@ Partial Public Class MainPage
     Public Sub btnDelete_Click(sender As Object, e As RoutedEventArgs)
         Dim SelectedFile As ServerFile = CType(CType(sender, Button).DataContext, ServerFile)
 
-        Dim result As MessageBoxResult = MessageBox.Show(("Weet je zeker dat je het bestand wilt verwijderen?"), "Verwijderen?", MessageBoxButton.OKCancel)
+        Dim result As MessageBoxResult = MessageBox.Show("Weet je zeker dat je het bestand wilt verwijderen?", "Verwijderen?", MessageBoxButton.OKCancel)
 
         If result = MessageBoxResult.OK Then
             Dim svc As FileManagerServiceClient = GetServiceClient()
@@ -537,10 +537,10 @@ Partial Public Class MainPage
         ' the services are called over https, so the security mode is set according to the scheme.
         Dim binding As New BasicHttpBinding(If(Application.Current.Host.Source.Scheme.Equals("https", StringComparison.InvariantCultureIgnoreCase), BasicHttpSecurityMode.Transport, BasicHttpSecurityMode.None))
 
-        ' Int32.MaxValue, the largest size allowed, so large folder trees are not rejected for
-        ' size. MaxBufferSize must match it for a buffered binding.
-        binding.MaxReceivedMessageSize = 2147483647
-        binding.MaxBufferSize = 2147483647
+        ' The largest size allowed, so large folder trees are not rejected for size.
+        ' MaxBufferSize must match it for a buffered binding.
+        binding.MaxReceivedMessageSize = Integer.MaxValue
+        binding.MaxBufferSize = Integer.MaxValue
 
         ' The service is also addressed relative to the hosting page.
         Dim serviceAddress = New Uri(HtmlPage.Document.DocumentUri, "FileManagerService.svc")

@@ -44,10 +44,8 @@ Public Class ImageSourceConverter
         Else
             tmpUri = New Uri(base & imageSource, UriKind.Absolute)
         End If
-        
-        Dim bif As New BitmapImage(tmpUri)
 
-        Return bif
+        Return New BitmapImage(tmpUri)
     End Function
 
     ''' <summary>
