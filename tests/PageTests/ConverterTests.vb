@@ -2,7 +2,7 @@ Imports SLFileManager.FileManagerServiceReference
 Imports SLFileManager.MyConverters
 
 ''' <summary>
-''' The converters as App.xaml makes them, for a page served at http://site/ (J27).
+''' The converters as App.xaml makes them, for a page served at http://site/.
 ''' </summary>
 Public Class ConverterTests
     Private Shared ReadOnly App As SLFileManager.App = MakeApp()
@@ -18,7 +18,7 @@ Public Class ConverterTests
     End Function
 
     <Fact>
-    Public Sub J27_PreviewsByExtension()
+    Public Sub PreviewsByExtension()
         Assert.Equal("http://site/docs/photo.JPG", Preview(New ServerFile With {._URLPath = "docs/", ._FileName = "photo.JPG"}))
         Assert.Equal("http://site/Images/Mediatypes/word.png", Preview("letter.DocX"))
         Assert.Equal("http://site/ConvertGif.ashx?link=a.gif", Preview("a.gif"))
@@ -30,7 +30,7 @@ Public Class ConverterTests
     End Sub
 
     <Fact>
-    Public Sub J27_ARerouteLeavesABitmapSharedByTwoImagesAsItWas()
+    Public Sub ARerouteLeavesABitmapSharedByTwoImagesAsItWas()
         App.Resources("ImageConverterUri") = "http://site/Image.ashx?u={0}"
         Dim bitmap As New System.Windows.Media.Imaging.BitmapImage(New Uri("http://site/p.jpg"))
         Dim first As New System.Windows.Controls.Image(), second As New System.Windows.Controls.Image()
@@ -41,7 +41,7 @@ Public Class ConverterTests
     End Sub
 
     <Fact>
-    Public Sub J27_TreeNodeStyleByFiles()
+    Public Sub TreeNodeStyleByFiles()
         Dim converter As TreeViewNodeStyleConverter = CType(App.Resources("TreeViewNodeStyleConverter"), TreeViewNodeStyleConverter)
         Assert.Same(App.Resources("TreeViewNodeStyleEmpty"), converter.Convert(Nothing, Nothing, Nothing, Nothing))
         Assert.Same(App.Resources("TreeViewNodeStyleEmpty"), converter.Convert(New ObjectModel.ObservableCollection(Of ServerFile)(), Nothing, Nothing, Nothing))

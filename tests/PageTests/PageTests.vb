@@ -28,7 +28,7 @@ Public Class PageTests
     End Function
 
     <Fact>
-    Public Sub J16_OpensTheTreeThatEachQueryFormSelects()
+    Public Sub OpensTheTreeThatEachQueryFormSelects()
         Dim all As String = Browse("", "show")
         Assert.Contains("tree:" & vbLf & "  * dom [TreeViewNodeStyleFull]" & vbLf & "    type [TreeViewNodeStyleFull]" & vbLf & "      sub [TreeViewNodeStyleFull]" & vbLf & "  other [TreeViewNodeStyleEmpty]" & vbLf & "files:" & vbLf & "  preview " & _Server.Address & "Images/Mediatypes/text.png | a.txt | btnSelect (collapsed) btnDelete" & vbLf & "Status: " & vbLf & "Path: " & _Server.Root & "\dom" & vbLf, all)
         Assert.Contains("tree:" & vbLf & "  * dom [TreeViewNodeStyleFull]" & vbLf & "    type [", Browse("?domain=dom", "show"))
@@ -41,7 +41,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J17_SelectingAFolderShowsItsFilesAndItsPath_ShortenedWhenLong()
+    Public Sub SelectingAFolderShowsItsFilesAndItsPath_ShortenedWhenLong()
         Directory.CreateDirectory(Disk("dom/type/sub/deeper"))
         Dim shown As String = Browse("", "select sub", "show", "select deeper", "show")
         Assert.Contains("  * sub [", shown)
@@ -52,7 +52,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J18_RefreshShowsWhatChangedOnDiskAndKeepsTheFolderSelected()
+    Public Sub RefreshShowsWhatChangedOnDiskAndKeepsTheFolderSelected()
         Browse("", "select type")
         File.WriteAllText(Disk("dom/type/new.txt"), "")
         Dim shown As String = Browse("", "select type", "show", "click BtnRefresh", "show")
@@ -63,7 +63,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J19_AddsAFolderInTheCurrentOne_ABlankOrOwnNameMakesNoCall()
+    Public Sub AddsAFolderInTheCurrentOne_ABlankOrOwnNameMakesNoCall()
         Dim shown As String = Browse("", "click BtnAddFolder", "type TbAddFolder  ", "click BtnAddFolderOK", "type TbAddFolder dom", "click BtnAddFolderOK", "show", "type TbAddFolder made", "click BtnAddFolderOK", "show")
         Assert.Contains("Status: " & vbLf, shown)
         Assert.Contains("open: PopupAddFolder TbAddFolder=dom BtnAddFolderOK", shown)
@@ -73,7 +73,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J20_RenamesTheFolderAndKeepsItSelected()
+    Public Sub RenamesTheFolderAndKeepsItSelected()
         Dim shown As String = Browse("", "select type", "click BtnRenameFolder", "show", "type TbFolderName kind", "click BtnFolderNameOK", "show")
         Assert.Contains("open: PopupFolderName TbFolderName=type BtnFolderNameOK", shown)
         Assert.Contains("    * kind [TreeViewNodeStyleFull]", shown)
@@ -81,7 +81,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J21_DeletesTheFolderOnOK_KeepsItOnCancel()
+    Public Sub DeletesTheFolderOnOK_KeepsItOnCancel()
         Browse("", "select sub", "click BtnDeleteFolder", "Cancel")
         Assert.True(Directory.Exists(Disk("dom/type/sub")))
         Dim shown As String = Browse("", "select sub", "click BtnDeleteFolder", "OK", "show")
@@ -92,14 +92,14 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J22_RenamesAFileInTheGrid_AnUnchangedNameMakesNoCall()
+    Public Sub RenamesAFileInTheGrid_AnUnchangedNameMakesNoCall()
         Assert.Contains("Status: " & vbLf, Browse("", "edit a.txt a.txt", "show"))
         Assert.Contains("| z.txt |", Browse("", "edit a.txt z.txt", "show"))
         Assert.True(File.Exists(Disk("dom/z.txt")))
     End Sub
 
     <Fact>
-    Public Sub J23_DeletesAFileOnOK_KeepsItOnCancel()
+    Public Sub DeletesAFileOnOK_KeepsItOnCancel()
         Browse("", "row a.txt btnDelete", "Cancel")
         Assert.True(File.Exists(Disk("dom/a.txt")))
         Assert.Contains("Status: File a.txt deleted", Browse("", "row a.txt btnDelete", "OK", "show"))
@@ -107,7 +107,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J24_DragsAFileAndAFolderOntoATreeFolder()
+    Public Sub DragsAFileAndAFolderOntoATreeFolder()
         Dim shown As String = Browse("", "drag a.txt other", "drag type other", "select other", "show")
         Assert.True(File.Exists(Disk("other/a.txt")))
         Assert.True(File.Exists(Disk("other/type/b.jpg")))
@@ -115,7 +115,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J25_UploadsIntoTheCurrentFolder()
+    Public Sub UploadsIntoTheCurrentFolder()
         Dim upload As String = Path.Combine(_Server.Root, "..", Guid.NewGuid().ToString("N") & ".txt")
         File.WriteAllText(upload, "uploaded")
         Dim shown As String = Browse("", "select sub", "click BtnUpload", "upload " & upload, "show")
@@ -127,7 +127,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J26_PicksAFileForTheCallerAndCloses()
+    Public Sub PicksAFileForTheCallerAndCloses()
         File.WriteAllText(Disk("dom/it's.txt"), "")
         Dim modal As String = Browse("?OpenModal=T", "show", "row a.txt btnSelect", "show")
         Assert.Contains("| a.txt | btnSelect btnDelete", modal)
@@ -137,7 +137,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J28_AFailedCallShowsThePageErrorText_AnUnhandledOneIsReportedToThePage()
+    Public Sub AFailedCallShowsThePageErrorText_AnUnhandledOneIsReportedToThePage()
         Browse("", "select sub")
         Directory.Delete(Disk("dom/type/sub"), True)
         Assert.Contains("Status: error on add in service", Browse("", "select sub", "click BtnDeleteFolder", "OK", "show"))

@@ -39,7 +39,7 @@ Public Class EventTests
     Private ReadOnly _Root As String = Serve()
 
     <Fact>
-    Public Sub J14_EachIngAndEdEventReachesABoundReceiverInOrder()
+    Public Sub EachIngAndEdEventReachesABoundReceiverInOrder()
         Dim service As New FileManagerService()
         Dim receiver As EventReceiver = CType(BindEvents.CreateInstanceFromClassName("ServiceTests.eventreceiver"), EventReceiver)
         BindEvents.BindEventsByName(service, receiver, True, "on", "EVENT")
@@ -82,7 +82,7 @@ Public Class WireTests
     End Sub
 
     <Fact>
-    Public Sub J15_ClientLibraryCallsTheRunningService()
+    Public Sub ClientLibraryCallsTheRunningService()
         Dim client = ServiceClient(_Server)
         Dim root As ServerFolder = client.GetFileTreeAll().Single()
         Assert.Equal({"dom", "other"}, root.SubFolders.Select(Function(f) f.FolderName).OrderBy(Function(n) n))

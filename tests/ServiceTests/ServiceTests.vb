@@ -28,7 +28,7 @@ Public Class ServiceJobTests
     End Function
 
     <Fact>
-    Public Sub J1_WholeTreeIsTheRootWithItsFolders()
+    Public Sub WholeTreeIsTheRootWithItsFolders()
         Dim root As ServerFolder = _Service.GetFileTreeAll().Single()
         Assert.Equal(Path.GetFileName(_Root), root.FolderName)
         Assert.Equal("dom,other", Names(root.SubFolders))
@@ -36,7 +36,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J2_J3_J4_TreesOfDomainTypeAndSubType()
+    Public Sub TreesOfDomainTypeAndSubType()
         Dim dom As ServerFolder = _Service.GetFileTreeDomain("dom").Single()
         Assert.Equal("dom", dom.FolderName)
         Assert.Equal(_Root, dom.FullPath)
@@ -49,7 +49,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J5_J6_J7_FoldersFilesAndAllFileNames()
+    Public Sub FoldersFilesAndAllFileNames()
         Assert.Equal("sub", Names(_Service.GetFolders(Path.Combine(_Root, "dom"), "type")))
         Assert.Equal("b.jpg", _Service.GetFiles(Path.Combine(_Root, "dom"), "type").Single().FileName)
         File.SetAttributes(Path.Combine(_Root, "dom", ".hidden"), FileAttributes.ReadOnly)
@@ -58,7 +58,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J8_J9_AddAndDeleteFolder()
+    Public Sub AddAndDeleteFolder()
         Assert.Equal("Folder new added", _Service.AddFolder(Path.Combine(_Root, "other"), "new"))
         Assert.True(Directory.Exists(Path.Combine(_Root, "other", "new")))
         Assert.Equal("Folder dom deleted", _Service.DeleteFolder(_Root, "dom"))
@@ -66,7 +66,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J10_RenameAndMoveFolder()
+    Public Sub RenameAndMoveFolder()
         _Service.UpdateFolder(Path.Combine(_Root, "dom"), "type", Path.Combine(_Root, "dom"), "kind")
         Assert.True(File.Exists(Path.Combine(_Root, "dom", "kind", "b.jpg")))
         Assert.Equal("Folder kind updated to kind", _Service.UpdateFolder(Path.Combine(_Root, "dom"), "kind", Path.Combine(_Root, "other"), "kind"))
@@ -74,7 +74,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J11_J12_DeleteRenameAndMoveFile()
+    Public Sub DeleteRenameAndMoveFile()
         Assert.Equal("File top.txt deleted", _Service.DeleteFile(_Root, "top.txt"))
         Assert.False(File.Exists(Path.Combine(_Root, "top.txt")))
         Assert.Equal("File a.txt updated to z.txt", _Service.UpdateFile(Path.Combine(_Root, "dom"), "a.txt", Path.Combine(_Root, "dom"), "z.txt"))
@@ -83,7 +83,7 @@ Public Class ServiceJobTests
     End Sub
 
     <Fact>
-    Public Sub J13_ResetShowsWhatChangedBehindTheService_OwnChangesShowWithoutIt()
+    Public Sub ResetShowsWhatChangedBehindTheService_OwnChangesShowWithoutIt()
         Assert.Equal("dom,other", Names(_Service.GetFileTreeAll()(0).SubFolders))
         Directory.CreateDirectory(Path.Combine(_Root, "behind"))
         Assert.Equal("dom,other", Names(_Service.GetFileTreeAll()(0).SubFolders))
